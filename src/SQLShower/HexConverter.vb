@@ -28,6 +28,15 @@ Namespace SQLShower
             Return strParam
         End Function
 
+        Friend Shared Function ToByteaString(ByVal yuusibaito As Object) As Object
+            ' PostgreSQL's bytea text: "\x" and two lowercase hex digits per byte. DBNull passes
+            ' through unchanged.
+            If yuusibaito Is DBNull.Value Then
+                Return DBNull.Value
+            End If
+            Return "\x" & CStr(ToHexString(yuusibaito)).ToLower()
+        End Function
+
     End Class
 #End Region
 End Namespace

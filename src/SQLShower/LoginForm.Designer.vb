@@ -280,7 +280,6 @@ Namespace SQLShower
             '
             'cmdLogin
             '
-            Me.cmdLogin.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.cmdLogin.Location = New System.Drawing.Point(24, 8)
             Me.cmdLogin.Name = "cmdLogin"
             Me.cmdLogin.Size = New System.Drawing.Size(80, 23)

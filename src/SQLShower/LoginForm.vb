@@ -84,9 +84,9 @@ Namespace SQLShower
         ''' --------------------------------------------------
         Private Sub frmLogin_Closing(ByVal sender As Object, ByVal ce As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-            ' cmdLogin has DialogResult OK, so every Login click starts closing the form. A failed
-            ' attempt sets stOpenError, which cancels that close and keeps the dialog open. The
-            ' flag is then cleared so the next close, such as Cancel, goes through.
+            ' A Login click closes the form with OK only when it logged in. A failed attempt sets
+            ' stOpenError, which the click clears again when it ends, so the next close, such as
+            ' Cancel, goes through.
             ce.Cancel = stOpenError
             stOpenError = False
         End Sub
@@ -115,7 +115,7 @@ Namespace SQLShower
                     ' ユーザー
                     strUser = Me.txtUser.Text.Trim
                     If strUser.Length > 0 Then
-                        sbConnect = sbConnect & "User=" & strUser & ";"
+                        sbConnect = sbConnect & "Username=" & strUser & ";"
                     Else
                         ' Each missing field adds a leading comma, and Substring(1) drops the
                         ' first one. So ",ユーザー,ホスト名" is shown as "ユーザー,ホスト名を入力してください。".
@@ -146,10 +146,10 @@ Namespace SQLShower
                 If strDB.Length > 0 Then
                     sbConnect = sbConnect & "Database=" & strDB & ";"
                 End If
-                sbConnect = sbConnect & "Protocol=" & Me.cboProtocol.SelectedValue & ";"
-                sbConnect = sbConnect & "Syncnotification=true;"
+                ' The server is read as it sends after set client_encoding=SJIS below.
+                sbConnect = sbConnect & "Encoding=shift_jis;"
                 If Me.chkSSL.Checked Then
-                    sbConnect = sbConnect & "SSL=True;"
+                    sbConnect = sbConnect & "SSL Mode=Require;Trust Server Certificate=true;"
                 End If
 
                 ' エラーチェック
@@ -197,11 +197,14 @@ Namespace SQLShower
                 Dim iex As Exception = ex.InnerException
                 If iex Is Nothing Then
                     Dim strCode As String = ""
+                    Dim strMessage As String = ex.Message
+                    Dim pgex As PostgresException = TryCast(ex, PostgresException)
                     ' With no server code the prefix is just "PGSQL : ".
-                    If ex.Code <> "" Then
-                        strCode = "-" & ex.Code
+                    If pgex IsNot Nothing Then
+                        strCode = "-" & pgex.SqlState
+                        strMessage = pgex.MessageText
                     End If
-                    MessageBox.Show("PGSQL" & strCode & " : " & ex.BaseMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("PGSQL" & strCode & " : " & strMessage, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
                     Dim sse As String = "System.Net.Sockets.SocketException: " & iex.Message & System.Environment.NewLine & iex.StackTrace
                     ' The inner exception is cast to SocketException only when its ToString equals
@@ -237,6 +240,10 @@ Namespace SQLShower
                 stOpenError = True
             Finally
                 Me.Cursor = Cursors.Default
+                If Not stOpenError Then
+                    Me.DialogResult = DialogResult.OK
+                End If
+                stOpenError = False
             End Try
         End Sub
 
@@ -333,7 +340,7 @@ Namespace SQLShower
                         Case "user"
                             Me.txtUser.Text = xpIter.Current.Value
                         Case "password"
-                            Me.txtUser.Text = xpIter.Current.Value
+                            Me.txtPassword.Text = xpIter.Current.Value
                         Case "hostname"
                             Me.txtHostName.Text = xpIter.Current.Value
                         Case "port"

@@ -186,10 +186,10 @@ Namespace SQLShower
         '\* 作成日  : 2006.9.20
         '\***********************************************************************/
         Private Sub pop_notice(ByVal sender As Object, ByVal e As NpgsqlNoticeEventArgs)
-            ' Each notice is prefixed with NewLine. RunCommand drops the first two characters (the
-            ' leading CRLF) before showing the text. For example, a single notice "x" is stored as
-            ' CRLF + "x" and shown as "x".
-            Me.pbInitialMessage = Me.pbInitialMessage & System.Environment.NewLine & e.Notice.Message
+            ' Each notice is prefixed with NewLine. RunCommand drops that leading NewLine before
+            ' showing the text. For example, a single notice "x" is stored as NewLine + "x" and
+            ' shown as "x".
+            Me.pbInitialMessage = Me.pbInitialMessage & System.Environment.NewLine & e.Notice.MessageText
         End Sub
 
 
@@ -359,7 +359,7 @@ Namespace SQLShower
                         paramname = Me.pTable.Rows.Item(x)("変数名").ToString().Trim()
                         paramvalue = Me.pTable.Rows.Item(x)("値").ToString()
                         If paramname.Length > 0 Then
-                            cmmd.Parameters.Add(paramname, paramvalue)
+                            cmmd.Parameters.AddWithValue(paramname, paramvalue)
                         End If
                     Next
                 End If
@@ -417,6 +417,7 @@ Namespace SQLShower
                         OrElse db = "smallint" _
                         OrElse db = "int4" _
                         OrElse db = "int" _
+                        OrElse db = "integer" _
                         OrElse db = "int8" _
                         OrElse db = "bigint" _
                         OrElse db = "number" _
@@ -428,6 +429,7 @@ Namespace SQLShower
                         OrElse db = "real" _
                         OrElse db = "float8" _
                         OrElse db = "float" _
+                        OrElse db = "double precision" _
                         OrElse db = "oid" _
                         Then
                             db = dr.GetDataTypeName(x).ToLower()
@@ -437,7 +439,8 @@ Namespace SQLShower
                             OrElse db = "smallint" Then
                                 column.DataType = Type.GetType("System.Int16")
                             ElseIf db = "int4" _
-                            OrElse db = "int" Then
+                            OrElse db = "int" _
+                            OrElse db = "integer" Then
                                 column.DataType = Type.GetType("System.Int32")
                             ElseIf db = "int8" _
                             OrElse db = "bigint" _
@@ -456,7 +459,8 @@ Namespace SQLShower
                                 column.DataType = Type.GetType("System.Single")
 
                             ElseIf db = "float8" _
-                            OrElse db = "float" Then
+                            OrElse db = "float" _
+                            OrElse db = "double precision" Then
                                 column.DataType = Type.GetType("System.Double")
 
                             End If
@@ -468,6 +472,7 @@ Namespace SQLShower
                         ElseIf db = "date" _
                          OrElse db = "datetime" _
                          OrElse db = "timestamp" _
+                         OrElse db = "timestamp without time zone" _
                          OrElse db = "time" _
                          OrElse db = "smalldatetime" _
                          OrElse db = "timestamptz" _
@@ -478,7 +483,8 @@ Namespace SQLShower
                             db = dr.GetDataTypeName(x).ToLower()
                             If db = "date" Then
                                 colstyle.Format = "d"
-                            ElseIf db = "timestamp" Then
+                            ElseIf db = "timestamp" _
+                            OrElse db = "timestamp without time zone" Then
                                 colstyle.Format = "G"
                             ElseIf db = "smalldatetime" Then
                                 colstyle.Format = "g"
@@ -588,15 +594,18 @@ Namespace SQLShower
 
             Catch exp As NpgsqlException
                 Dim errcode As String = ""
-                ' The SQLSTATE is added only when present. For example, code 42P01 gives
+                Dim pgexp As PostgresException = TryCast(exp, PostgresException)
+                ExeErrMsg = exp.Message
+                ' The SQLSTATE is added only when the server sent one. For example, code 42P01 gives
                 ' "PGSQL-42P01 : " followed by the message, then the hint on a new line if there
                 ' is one.
-                If exp.Code <> "" Then
-                    errcode = "-" & exp.Code
+                If pgexp IsNot Nothing Then
+                    errcode = "-" & pgexp.SqlState
+                    ExeErrMsg = pgexp.MessageText
                 End If
-                ExeErrMsg = "PGSQL" & errcode & " : " & exp.BaseMessage
-                If (exp.Hint.Length > 0) Then
-                    ExeErrMsg = ExeErrMsg & System.Environment.NewLine & exp.Hint
+                ExeErrMsg = "PGSQL" & errcode & " : " & ExeErrMsg
+                If pgexp IsNot Nothing AndAlso pgexp.Hint <> "" Then
+                    ExeErrMsg = ExeErrMsg & System.Environment.NewLine & pgexp.Hint
                 End If
                 mx = -1
             Catch exp As System.ArgumentOutOfRangeException
@@ -621,7 +630,7 @@ Namespace SQLShower
                 ' two is shown. Both are cleared afterwards, so neither is repeated on the next
                 ' run.
                 If Me.pbInitialMessage.Length > 0 Then
-                    MessageBox.Show(Me.pbInitialMessage.Substring(2), "Database Information", _
+                    MessageBox.Show(Me.pbInitialMessage.Substring(System.Environment.NewLine.Length), "Database Information", _
                     MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ElseIf Me.pbInitialDatabase.Length > 0 Then
                     MessageBox.Show(Me.pbInitialDatabase, "Database Information", _
@@ -1041,10 +1050,13 @@ Namespace SQLShower
                 End If
             Catch err As Npgsql.NpgsqlException
                 Dim errcode As String = ""
-                If err.Code <> "" Then
-                    errcode = "-" & err.Code
+                Dim errmsg As String = err.Message
+                Dim pgerr As PostgresException = TryCast(err, PostgresException)
+                If pgerr IsNot Nothing Then
+                    errcode = "-" & pgerr.SqlState
+                    errmsg = pgerr.MessageText
                 End If
-                MessageBox.Show("PGSQL" & errcode & " : " & err.BaseMessage, "Database Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("PGSQL" & errcode & " : " & errmsg, "Database Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Catch e As Exception
                 MessageBox.Show(e.ToString())
                 Console.WriteLine(e.ToString())

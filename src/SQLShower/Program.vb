@@ -77,7 +77,7 @@ Friend Class Program
 
             Dim fileName As String
 
-            fileName = BaseDirectory & System.Text.Encoding.Unicode.GetString(New Byte() {&H2E, 0, &H73, 0, &H71, 0, &H6C, 0, &H73, 0, &H68, 0, &H6F, 0, &H77, 0, &H65, 0, &H72, 0}) & ShortTag
+            fileName = LicenseFile()
 
             Dim fsIn As New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
@@ -138,6 +138,18 @@ Friend Class Program
         End Try
 
 
+    End Function
+
+
+    Friend Shared Function LicenseFile() As String
+        Return BaseDirectory & System.Text.Encoding.Unicode.GetString(New Byte() {&H2E, 0, &H73, 0, &H71, 0, &H6C, 0, &H73, 0, &H68, 0, &H6F, 0, &H77, 0, &H65, 0, &H72, 0}) & ShortTag
+    End Function
+
+
+    Friend Shared Function GetServerVersion() As String
+        'サーバーのバージョン(major.minor)
+        Dim ver() As String = Title.Split("."c)
+        Return ver(0) & "." & ver(1)
     End Function
 
 

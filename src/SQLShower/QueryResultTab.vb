@@ -55,6 +55,10 @@ Friend Class QueryResultTab
             Me.m_Table = Value
         End Set
     End Property
+    Friend Sub InsertSqlLog(ByVal sql As String)
+        ' The newest statement comes first, as OnPopup lists it.
+        Me.CommandHistory.Insert(0, sql)
+    End Sub
     Friend ReadOnly Property ResultGrid() As System.Windows.Forms.DataGrid
         Get
             Return Me.m_Grid
