@@ -197,7 +197,15 @@ Namespace SQLShower.Tests
                     Steps.Enqueue(Sub(about) about.Close())
                     Click(main, "mnuHelpabout")
                 End Sub)
+            ' The entered name and code are what CheckLicense reads back, through its encryptor.
+            Dim stored As String()
+            Using des As New Security.Cryptography.TripleDESCryptoServiceProvider(),
+                  reader As New IO.StreamReader(New Security.Cryptography.CryptoStream(IO.File.OpenRead(Program.LicenseFile()),
+                      des.CreateEncryptor(Program.CipherKey, Program.CipherIv), Security.Cryptography.CryptoStreamMode.Read), Text.Encoding.Unicode)
+                stored = {reader.ReadLine(), reader.ReadLine()}
+            End Using
             IO.File.Delete(Program.LicenseFile())
+            Assert.Equal({"someone", "0123"}, stored)
             Assert.StartsWith("PostgreSQL 1", version)
             Assert.True(registerShown)
             Assert.True(registerStayedOpen)

@@ -31,7 +31,7 @@ Namespace SQLShower
                 ' CheckLicense reads the file through an encryptor, so the name and the code are
                 ' stored decrypted, in whole blocks, and read back as its first two lines.
                 buf = System.Text.Encoding.Unicode.GetBytes(txtName.Text & vbCrLf & txtCode.Text & vbCrLf)
-                ReDim Preserve buf((buf.Length + 7) \ 8 * 8 - 1)
+                ReDim Preserve buf(((buf.Length + 7) \ 8) * 8 - 1)
                 crytDES.Padding = System.Security.Cryptography.PaddingMode.None
                 K = New System.Security.Cryptography.CryptoStream(New System.IO.FileStream(Program.LicenseFile(), System.IO.FileMode.Create), _
                     crytDES.CreateDecryptor(Program.CipherKey, Program.CipherIv), System.Security.Cryptography.CryptoStreamMode.Write)
