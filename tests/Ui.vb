@@ -30,6 +30,7 @@ Namespace SQLShower.Tests
             Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible)
             If f Is Nothing Then
             ElseIf f.GetType().Name = "MessageBoxForm" Then
+                ' Mono's message box is a form that keeps its text in msgbox_text.
                 Boxes.Add(Part(Of String)(f, "msgbox_text"))
                 f.DialogResult = Answer
             ElseIf TypeOf f Is InputBoxForm Then
