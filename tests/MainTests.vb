@@ -227,15 +227,11 @@ Namespace SQLShower.Tests
 
         <Fact>
         Public Sub ExitClosesTheMainWindow()
-            Dim leftOpen As Boolean
-            Using d As New Driver(Sub(f) LogIn(f, UserName, Password, "localhost", Port),
-                                  Sub(f) Click(f, "mnuExit"),
-                                  Sub(f)
-                                      leftOpen = True
-                                      f.Close()
-                                  End Sub)
-                Program.Main()
-            End Using
+            Dim leftOpen As Boolean = True
+            WithMain(Sub(main)
+                         Click(main, "mnuExit")
+                         leftOpen = main.Visible
+                     End Sub)
             Assert.False(leftOpen)
             Assert.Equal(ConnectionState.Closed, Program.Connection.State)
         End Sub
