@@ -41,14 +41,16 @@ Namespace SQLShower.Tests
             Using d As New Driver(Sub(f) LogIn(f, "", Password, "", Port),
                                   Sub(f) LogIn(f, UserName, "wrong", "localhost", Port),
                                   Sub(f) LogIn(f, UserName, Password, "localhost", "1"),
+                                  Sub(f) LogIn(f, UserName, Password, "localhost", "abc"),
                                   Sub(f) Part(Of Button)(f, "cmdCancel").PerformClick())
                 result = New LoginForm().ShowDialog()
             End Using
             Assert.Equal(DialogResult.Cancel, result)
-            Assert.Equal(3, Boxes.Count)
+            Assert.Equal(4, Boxes.Count)
             Assert.Equal("ユーザー,ホスト名を入力してください。", Boxes(0))
             Assert.Equal("PGSQL-28P01 : password authentication failed for user """ & UserName & """", Boxes(1))
             Assert.Contains("refused", Boxes(2))
+            Assert.Equal("[ポート]には数字を入力してください。", Boxes(3))
         End Sub
 
         <Fact>

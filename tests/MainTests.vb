@@ -38,11 +38,13 @@ Namespace SQLShower.Tests
 
                     Run(main, "select 'x' as only")
                     Assert.Equal({New Object() {"x"}}, Grid(Sheet(main)))
+                    Assert.Equal(1, Sheet(main).ResultGrid.VisibleColumnCount)
+                    Run(main, " ")
                     Run(main, "update fruit set price = 3")
                     Run(main, "select * from nosuch")
                     Run(main, "select lenght('x')")
                     Run(main, "do $$ begin raise notice 'hello'; end $$")
-                    Assert.Equal({"処理が完了しました。", "2行更新しました。", "2行更新しました。",
+                    Assert.Equal({"処理が完了しました。", "2行更新しました。", "SQL文が入力されていません。", "2行更新しました。",
                                   "PGSQL-42P01 : relation ""nosuch"" does not exist",
                                   "PGSQL-42883 : function lenght(unknown) does not exist" & NL & "No function matches the given name and argument types. You might need to add explicit type casts.",
                                   "hello"}, Boxes)
@@ -71,6 +73,7 @@ Namespace SQLShower.Tests
         Public Sub ExplainShowsThePlanAndKeepsTheStatement()
             WithMain(
                 Sub(main)
+                    Run(main, "select 1 as a, 2 as b")
                     Run(main, "select 1", "mnuExplain")
                     Dim tab As QueryResultTab = Sheet(main)
                     Dim plan As DataGridColumnStyle = Styles(tab)(0)
@@ -78,7 +81,10 @@ Namespace SQLShower.Tests
                     Using g As Graphics = tab.ResultGrid.CreateGraphics()
                         Assert.InRange(plan.Width, g.MeasureString(CStr(Grid(tab)(0)(0)), tab.ResultGrid.Font).Width, 1000)
                     End Using
-                    Assert.Equal({"select 1"}, tab.CommandHistory.Cast(Of String)())
+                    ' What the grid shows: the plan column alone, at that width.
+                    Assert.Equal(1, tab.ResultGrid.VisibleColumnCount)
+                    Assert.Equal(plan.Width, tab.ResultGrid.GetCellBounds(0, 0).Width)
+                    Assert.Equal({"select 1", "select 1 as a, 2 as b"}, tab.CommandHistory.Cast(Of String)())
                     Assert.Equal("select 1", tab.Tag)
 
                     ' A failing statement leaves the sheet's history and SQL alone.
@@ -90,7 +96,7 @@ Namespace SQLShower.Tests
                     Assert.Equal("Result1", Sheet(main).Text)
                     Assert.Equal({"select 2"}, Sheet(main).CommandHistory.Cast(Of String)())
                     Assert.Equal("QUERY PLAN", Styles(Sheet(main))(0).HeaderText)
-                    Assert.Equal({"select 1"}, tab.CommandHistory.Cast(Of String)())
+                    Assert.Equal({"select 1", "select 1 as a, 2 as b"}, tab.CommandHistory.Cast(Of String)())
                 End Sub)
         End Sub
 

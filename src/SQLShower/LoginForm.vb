@@ -235,6 +235,10 @@ Namespace SQLShower
                         MessageBox.Show("NET-" & ex.ErrorCode & " : " & ex.ToString, "Network Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Select
                 stOpenError = True
+            Catch ex As ArgumentException When TypeOf ex.InnerException Is FormatException
+                ' A non-numeric port is refused by the NpgsqlConnection constructor.
+                MessageBox.Show("[ポート]には数字を入力してください。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                stOpenError = True
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
                 stOpenError = True

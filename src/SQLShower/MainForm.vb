@@ -363,6 +363,8 @@ Namespace SQLShower
                         End If
                     Next
                 End If
+                ' An empty or blank statement is reported by the ArgumentOutOfRangeException catch below.
+                If _sql_.Trim().Length = 0 Then Throw New ArgumentOutOfRangeException("_sql_")
                 dr = cmmd.ExecuteReader()
                 cmmd = Nothing
 
@@ -521,7 +523,6 @@ Namespace SQLShower
 
                     dt2 = Nothing
 
-                    _TabPage_.ResultGrid.TableStyles.Add(tmpStyle)
                     ' The new tab enters the control only here, after its columns are known.
                     ' Selecting it raises OnChangeSelectedTab, which is suppressed at this point.
                     If _isNewCreate_ Then
@@ -565,6 +566,9 @@ Namespace SQLShower
                         field = Nothing
                     Loop
                     _TabPage_.ResultGrid.DataSource = _TabPage_.ResultTable
+                    ' The style is added after binding: a bound grid takes a newly added style as its
+                    ' current one, where one added while unbound may keep showing the old columns.
+                    _TabPage_.ResultGrid.TableStyles.Add(tmpStyle)
                     'レコード選択数の出力.
                     '\-----------------------------------------------------------------------/
                     Me.sbpMessage.Text = dta.Rows.Count & "行選択しました。"
