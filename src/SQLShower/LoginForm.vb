@@ -410,33 +410,31 @@ Namespace SQLShower
                     xmlDoc.Load(CONFIGFILE)
                 Catch ex As System.IO.FileNotFoundException
                     xmlDoc.LoadXml("<?xml version=""1.0""?><aliases></aliases>")
-                Finally
-                    ' These steps sit in Finally, so they also run when Load fails with an error
-                    ' other than a missing file, before that error reaches the outer Catch.
-                    rootElement = xmlDoc.DocumentElement()
-
-                    ' An alias already in the list is replaced by removing its element and
-                    ' appending a new one, so it moves to the end of the file. When focus leaves
-                    ' cboAlias for the button, cboAlias_Leave has already set SelectedIndex by
-                    ' exact name.
-                    If Me.cboAlias.SelectedIndex >= 0 Then
-                        rootElement.RemoveChild(rootElement.SelectSingleNode("alias[@name=" & toXPathLiteral(Me.cboAlias.Text) & "]"))
-                    Else
-                        Me.cboAlias.Items.Add(Me.cboAlias.Text)
-                    End If
-
-                    aliasElement = xmlDoc.CreateElement("alias")
-                    aliasElement.SetAttribute("name", Me.cboAlias.Text)
-
-                    writeConfig(Me.pnlInput, childElement, xmlDoc, aliasElement)
-                    rootElement.AppendChild(aliasElement)
-                    xmlDoc.Save(CONFIGFILE)
-
-                    MessageBox.Show("エイリアス[ " & Me.cboAlias.Text & " ]を保存しました。", _
-                                "保存", _
-                                MessageBoxButtons.OK, _
-                                MessageBoxIcon.Information)
                 End Try
+
+                rootElement = xmlDoc.DocumentElement()
+
+                ' An alias already in the list is replaced by removing its element and
+                ' appending a new one, so it moves to the end of the file. When focus leaves
+                ' cboAlias for the button, cboAlias_Leave has already set SelectedIndex by
+                ' exact name.
+                If Me.cboAlias.SelectedIndex >= 0 Then
+                    rootElement.RemoveChild(rootElement.SelectSingleNode("alias[@name=" & toXPathLiteral(Me.cboAlias.Text) & "]"))
+                Else
+                    Me.cboAlias.Items.Add(Me.cboAlias.Text)
+                End If
+
+                aliasElement = xmlDoc.CreateElement("alias")
+                aliasElement.SetAttribute("name", Me.cboAlias.Text)
+
+                writeConfig(Me.pnlInput, childElement, xmlDoc, aliasElement)
+                rootElement.AppendChild(aliasElement)
+                xmlDoc.Save(CONFIGFILE)
+
+                MessageBox.Show("エイリアス[ " & Me.cboAlias.Text & " ]を保存しました。", _
+                            "保存", _
+                            MessageBoxButtons.OK, _
+                            MessageBoxIcon.Information)
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
             Finally

@@ -829,7 +829,7 @@ Namespace SQLShower
         '\*         : ダイアログを表示する場合はpstr_path_に""を入力
         '\***********************************************************************/
         Private Sub SaveTextFile(Optional ByVal pstr_path_ As String = "")
-            Dim dt_ As StreamWriter
+            Dim dt_ As StreamWriter = Nothing
             Try
                 '名前が設定されていない場合、名前を付けてを開く.
                 '\-----------------------------------------------------------------------/
@@ -856,6 +856,13 @@ Namespace SQLShower
             Catch exp As Exception
                 MessageBox.Show(exp.ToString(), "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
+                Try
+                    ' A write that fails before Close leaves the file open, so it is closed here.
+                    ' dt_ is Nothing when the dialog was cancelled, and a second failure to flush
+                    ' the same text, already reported above, is ignored.
+                    If dt_ IsNot Nothing Then dt_.Close()
+                Catch exp As Exception
+                End Try
                 dt_ = Nothing
             End Try
         End Sub
@@ -1138,6 +1145,7 @@ Namespace SQLShower
                         maxsize = numPix
                     End If
                 Next
+                g.Dispose()
                 Return maxsize + numMargin
 
             End With
