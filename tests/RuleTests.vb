@@ -10,12 +10,12 @@ Namespace SQLShower.Tests
 
         <Fact>
         Public Sub ServerVersionKeepsMajorAndMinor()
-            Dim title As String = Program.Title
-            Program.Title = "9.6.24"
+            Dim version As String = Program.ServerVersion
+            Program.ServerVersion = "9.6.24"
             Try
                 Assert.Equal("9.6", Program.GetServerVersion())
             Finally
-                Program.Title = title
+                Program.ServerVersion = version
             End Try
         End Sub
 

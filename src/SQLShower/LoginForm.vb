@@ -165,7 +165,7 @@ Namespace SQLShower
                     ' サーバーコマンド生成
                     Program.Command = New NpgsqlCommand()
                     ' バージョン情報更新
-                    Program.Title = Program.Connection.ServerVersion.ToString
+                    Program.ServerVersion = Program.Connection.ServerVersion.ToString
 
                     Program.Command.Connection = Program.Connection
 

@@ -932,7 +932,7 @@ Namespace SQLShower
                                 End If
                                 If Convert.IsDBNull(.Rows(i).Item(j)) Then
                                     'NULLの時は既定の文字列を入れておく.
-                                    sbuf = Program.StatusText
+                                    sbuf = Program.NullText
                                 Else
                                     ' Values are converted with CStr, so numbers and dates follow
                                     ' the current culture.

@@ -7,7 +7,7 @@ Friend Class Program
 
 #Region " declaration "
 
-    Friend Shared StatusText As String
+    Friend Shared NullText As String
 
     Friend Shared Connection As New NpgsqlConnection
 
@@ -22,7 +22,7 @@ Friend Class Program
 
     Private Const strKey As String = ""
 
-    Friend Shared Title As String
+    Friend Shared ServerVersion As String
 
     Friend Shared ProductDescription As String = strNowTableName & " for " & DatabaseType
 
@@ -49,14 +49,13 @@ Friend Class Program
 
     <STAThread()> _
     Friend Shared Sub Main()
-        Dim f1 As New LoginForm
-        Dim ufmTerminal As New InputBoxForm
+        Dim frmLogin As New LoginForm
 
 
-        StatusText = "(Null)"
-        If f1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            Dim frmShower As New MainForm
-            frmShower.ShowDialog()
+        NullText = "(Null)"
+        If frmLogin.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            Dim frmMain As New MainForm
+            frmMain.ShowDialog()
 
             Connection.Close()
         End If
@@ -148,7 +147,7 @@ Friend Class Program
 
     Friend Shared Function GetServerVersion() As String
         'サーバーのバージョン(major.minor)
-        Dim ver() As String = Title.Split("."c)
+        Dim ver() As String = ServerVersion.Split("."c)
         Return ver(0) & "." & ver(1)
     End Function
 

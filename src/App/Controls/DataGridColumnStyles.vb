@@ -8,9 +8,9 @@ Namespace App.Controls
         Inherits System.Windows.Forms.DataGridTextBoxColumn
 
         Friend Sub New()
-            ' StatusText is read once, when the column is built, so later changes to it do not
+            ' Program.NullText is read once, when the column is built, so later changes to it do not
             ' reach existing columns.
-            Me.NullText = SQLShower.Program.StatusText
+            Me.NullText = SQLShower.Program.NullText
         End Sub
 
     End Class
@@ -109,7 +109,7 @@ Namespace App.Controls
         'Copied from System.Windows.Forms.DataGridTextBoxColumn
         'because there was "Friend Function"
         Private Overloads Function GetText(ByVal value As Object) As String
-            ' DBNull is shown as NullText, which is the StatusText set by the base column.
+            ' DBNull is shown as NullText, which is the Program.NullText set by the base column.
             If TypeOf value Is DBNull Then
                 Return NullText
             ElseIf Not Format Is Nothing AndAlso Not Format.Length = 0 _
