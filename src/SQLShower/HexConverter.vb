@@ -4,37 +4,37 @@ Namespace SQLShower
 
         Inherits System.Object
 
-        Friend Shared Function ToHexString(ByVal yuusibaito As Object) As Object
+        Friend Shared Function ToHexString(ByVal value As Object) As Object
 
             ' DBNull passes through unchanged. Any other value that is not a Byte array makes the
             ' CType below throw.
-            If yuusibaito Is DBNull.Value Then '     DBNull
+            If value Is DBNull.Value Then '     DBNull
                 Return DBNull.Value
             End If
 
-            Dim strParam As String = ""
-            Dim bitung As Byte()
+            Dim hexText As String = ""
+            Dim bytes As Byte()
 
 
-            bitung = CType(yuusibaito, Byte())
+            bytes = CType(value, Byte())
 
             Dim i As Integer
-            For i = 0 To CType(bitung, Array).Length - 1
+            For i = 0 To bytes.Length - 1
                 ' Two uppercase hex digits per byte, e.g. {10, 255} gives "0AFF". An empty array
                 ' gives "".
-                strParam = strParam + (bitung(i)).ToString("X2")
+                hexText = hexText + bytes(i).ToString("X2")
             Next
 
-            Return strParam
+            Return hexText
         End Function
 
-        Friend Shared Function ToByteaString(ByVal yuusibaito As Object) As Object
+        Friend Shared Function ToByteaString(ByVal value As Object) As Object
             ' PostgreSQL's bytea text: "\x" and two lowercase hex digits per byte. DBNull passes
             ' through unchanged.
-            If yuusibaito Is DBNull.Value Then
+            If value Is DBNull.Value Then
                 Return DBNull.Value
             End If
-            Return "\x" & CStr(ToHexString(yuusibaito)).ToLower()
+            Return "\x" & CStr(ToHexString(value)).ToLower()
         End Function
 
     End Class
