@@ -98,8 +98,8 @@ Namespace SQLShower
         ''' <remarks></remarks>
         ''' ============================================================================
         Private Sub cmdLogin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-            Dim sbConnect As String = ""
-            Dim sbErrors As String = ""
+            Dim strConnect As String = ""
+            Dim strErrors As String = ""
             Dim strUser As String
             Dim strPassword As String
             Dim strHostName As String
@@ -115,16 +115,16 @@ Namespace SQLShower
                     ' ユーザー
                     strUser = Me.txtUser.Text.Trim
                     If strUser.Length > 0 Then
-                        sbConnect = sbConnect & "Username=" & strUser & ";"
+                        strConnect = strConnect & "Username=" & strUser & ";"
                     Else
                         ' Each missing field adds a leading comma, and Substring(1) drops the
                         ' first one. So ",ユーザー,ホスト名" is shown as "ユーザー,ホスト名を入力してください。".
-                        sbErrors = sbErrors & ",ユーザー"
+                        strErrors = strErrors & ",ユーザー"
                     End If
                     ' パスワード
                     strPassword = Me.txtPassword.Text.Trim
                     If strPassword.Length > 0 Then
-                        sbConnect = sbConnect & "Password=" & strPassword & ";"
+                        strConnect = strConnect & "Password=" & strPassword & ";"
                     End If
                 End If
                 ' ホスト名
@@ -134,30 +134,30 @@ Namespace SQLShower
                 ' データベース
                 strDB = Me.txtDB.Text.Trim
                 If strHostName.Length > 0 Then
-                    sbConnect = sbConnect & "Server=" & strHostName & ";"
+                    strConnect = strConnect & "Server=" & strHostName & ";"
                 Else
-                    sbErrors = sbErrors & ",ホスト名"
+                    strErrors = strErrors & ",ホスト名"
                 End If
                 ' Port and database are added only when nonblank, so no empty key reaches the
                 ' connection string.
                 If strPort.Length > 0 Then
-                    sbConnect = sbConnect & "Port=" & strPort & ";"
+                    strConnect = strConnect & "Port=" & strPort & ";"
                 End If
                 If strDB.Length > 0 Then
-                    sbConnect = sbConnect & "Database=" & strDB & ";"
+                    strConnect = strConnect & "Database=" & strDB & ";"
                 End If
                 ' The server is read as it sends after set client_encoding=SJIS below.
-                sbConnect = sbConnect & "Encoding=shift_jis;"
+                strConnect = strConnect & "Encoding=shift_jis;"
                 If Me.chkSSL.Checked Then
-                    sbConnect = sbConnect & "SSL Mode=Require;Trust Server Certificate=true;"
+                    strConnect = strConnect & "SSL Mode=Require;Trust Server Certificate=true;"
                 End If
 
                 ' エラーチェック
                 '----------------------------------------------------------------------
-                If sbErrors.Length = 0 Then
+                If strErrors.Length = 0 Then
                     ' 接続実行
                     '----------------------------------------------------------------------
-                    Program.Connection = New NpgsqlConnection(sbConnect)
+                    Program.Connection = New NpgsqlConnection(strConnect)
                     ' Program.Connection is replaced before Open, so after a failure it holds the
                     ' unopened connection.
                     Program.Connection.Open()
@@ -186,7 +186,7 @@ Namespace SQLShower
                 Else
                     ' 入力チェック
                     '----------------------------------------------------------------------
-                    MessageBox.Show(sbErrors.Substring(1) & "を入力してください。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show(strErrors.Substring(1) & "を入力してください。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     stOpenError = True
                 End If
             Catch ex As System.IO.IOException
@@ -291,8 +291,8 @@ Namespace SQLShower
 
             Catch ex As System.IO.FileNotFoundException
                 ' 初回起動時は出ないほうが、優しいか？
-                If Not CType(ex, System.IO.FileNotFoundException).FileName.EndsWith("\" & CONFIGFILE) Then
-                    MessageBox.Show(CType(ex, System.IO.FileNotFoundException).Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not ex.FileName.EndsWith("\" & CONFIGFILE) Then
+                    MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
@@ -454,7 +454,7 @@ Namespace SQLShower
                 For Each ctl In panel.Controls
                     ' This matches the exact runtime type name, so a subclass of these controls is
                     ' ignored.
-                    Select Case CType(ctl, Object).GetType.Name
+                    Select Case ctl.GetType.Name
                         Case "TextBox"
                             ' The password is never written. Each element name comes from the
                             ' control's Tag, which readAlias matches on.
@@ -552,10 +552,8 @@ Namespace SQLShower
         ''' ============================================================================
         Private Sub cleanInput(ByVal panel As Panel)
             Dim ctl As Control
-            Dim ctChk As String
             For Each ctl In panel.Controls
-                ctChk = CType(ctl, Object).GetType.Name
-                Select Case ctChk
+                Select Case ctl.GetType.Name
                     Case "TextBox"
                         ctl.Text = ""
                     Case "CheckBox"
@@ -578,10 +576,8 @@ Namespace SQLShower
             Dim obj As Object
             Dim data As String
             Dim rest As String
-            Dim key As Keys
 
-            key = e.KeyCode
-            Select Case key
+            Select Case e.KeyCode
                 ' Keys.Back has an empty Case, so, like the arrow and Delete keys, it leaves the
                 ' text alone and lets the user erase the suggestion.
                 Case Keys.Back
@@ -603,7 +599,7 @@ Namespace SQLShower
                     found = target.FindString(selstr)
                     If found >= 0 Then
                         obj = target.Items(found)
-                        data = CType(target, System.Windows.Forms.ListControl).GetItemText(obj)
+                        data = target.GetItemText(obj)
                         rest = data.Substring(selstr.Length)
                         target.Text = selstr + rest
                         target.SelectionStart = selstr.Length
