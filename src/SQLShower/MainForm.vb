@@ -27,11 +27,11 @@ Namespace SQLShower
             Me.Text = Me.ProductName & Program.ProductDescription
             '-- アイコンの設定を行う.
             '\-----------------------------------------------------------------------/
-            Dim bss As Assembly = Me.GetType().Assembly
+            Dim asm As Assembly = Me.GetType().Assembly
             Dim rm As New ResourceManager( _
                 "SQLShower.Common" _
-                , bss)
-            Dim uad As String = ""
+                , asm)
+            Dim userAndDb As String = ""
             ' The icon is looked up under this key in the SQLShower.Common resources of this
             ' assembly.
             Me.Icon = CType(rm.GetObject("Icon.PostgreSQL"), System.Drawing.Icon)
@@ -41,15 +41,15 @@ Namespace SQLShower
                 ' If attaching the connection or reading the database name fails, the Finally
                 ' block still tries to read the current user.
                 Program.Command.Connection = Program.Connection
-                uad = uad & " DB:" & Program.Connection.Database
+                userAndDb = userAndDb & " DB:" & Program.Connection.Database
             Catch ex As Exception
             Finally
                 Try
                     Program.Command.CommandText = "select current_user;"
                     ' This overwrites CommandText on the shared command. RunCommand sets its own
                     ' text before every execution.
-                    uad &= " USER:" & Program.Command.ExecuteScalar()
-                Catch ex12 As Exception
+                    userAndDb &= " USER:" & Program.Command.ExecuteScalar()
+                Catch ex As Exception
                 End Try
             End Try
             ' Explain is hidden for servers older than 7.3, together with its separator.
@@ -61,8 +61,8 @@ Namespace SQLShower
             Try
                 ' Substring(1) drops the leading space. If neither name could be read, the string
                 ' is empty and the exception is ignored, leaving the panel text unchanged.
-                Me.sbpUserName.Text = uad.Substring(1)
-            Catch ex12 As Exception
+                Me.sbpUserName.Text = userAndDb.Substring(1)
+            Catch ex As Exception
             End Try
             '-- シート用contextmenuの初期化を行う.
             '\-----------------------------------------------------------------------/
@@ -146,8 +146,8 @@ Namespace SQLShower
         ''' Notices and the completion text are collected here during execution, then shown and
         ''' cleared in RunCommand's Finally block.
         ''' </summary>
-        Private pbInitialMessage As String = ""
-        Private pbInitialDatabase As String = ""
+        Private psNoticeText As String = ""
+        Private psCompletionText As String = ""
         Private pbInitialTarget As String = ""
         Private pbInitialRole As String = ""
         Private pbInitialSchema As String = ""
@@ -158,7 +158,7 @@ Namespace SQLShower
         ''' True while RunCommand runs. In that state, OnChangeSelectedTab skips moving SQL between
         ''' the editor and the tab Tags.
         ''' </summary>
-        Private pbTab_Selected_Enabled As Boolean = False
+        Private pbTab_Selected_Suppressed As Boolean = False
         '-- trueの時タブページ削除直後.
         '\-----------------------------------------------------------------------/
         Private pbTabRemoved As Boolean = False
@@ -189,7 +189,7 @@ Namespace SQLShower
             ' Each notice is prefixed with NewLine. RunCommand drops that leading NewLine before
             ' showing the text. For example, a single notice "x" is stored as NewLine + "x" and
             ' shown as "x".
-            Me.pbInitialMessage = Me.pbInitialMessage & System.Environment.NewLine & e.Notice.MessageText
+            Me.psNoticeText = Me.psNoticeText & System.Environment.NewLine & e.Notice.MessageText
         End Sub
 
 
@@ -320,22 +320,19 @@ Namespace SQLShower
                                              ) As Integer
             '-- タブ選択時の処理を抑止する.
             '\-----------------------------------------------------------------------/
-            Me.pbTab_Selected_Enabled = True
+            Me.pbTab_Selected_Suppressed = True
             ' The default of 0 is returned for a result set; 1 is returned for a row count and -1
             ' on any error.
-            Dim mx As Integer = 0
+            Dim result As Integer = 0
             Dim dr As NpgsqlDataReader = Nothing
-            Dim field As System.Data.DataRow
+            Dim row As System.Data.DataRow
             Dim ExeErrMsg As String = ""
             Dim x As Integer
             Dim dta As System.Data.DataTable
             Dim tmpStyle As DataGridTableStyle
             Dim column As DataColumn
             Dim colstyle As NullTextColumn
-            Dim NpgsqlCol As CenteredTextColumn
-            Dim db As String
-            Dim tabctl As TabControl
-            Dim dt2 As DataColumnCollection
+            Dim typeName As String
             Dim values() As Object
             Dim paramname As String
             Dim paramvalue As String
@@ -400,11 +397,10 @@ Namespace SQLShower
                     ' This matches the row header width of dgVariable.
                     tmpStyle.RowHeaderWidth = 17
 
-                    dt2 = dta.Columns
                     ' All columns are removed so that the ones added below are the only columns
                     ' and appear in field order. The MappingName and header logic later in this
                     ' method depends on that order.
-                    dt2.Clear()
+                    dta.Columns.Clear()
                     '-- テーブル構造の設定を行う.
                     '\-----------------------------------------------------------------------/
                     For x = 0 To ccnt - 1
@@ -413,100 +409,96 @@ Namespace SQLShower
                         ' Type names are compared in lower case. Numeric types get a typed column
                         ' and a centered style. Date and time types get a DateTime column and a
                         ' format. Any other type keeps the default String column.
-                        db = dr.GetDataTypeName(x).ToLower()
-                        If db = "tinyint" _
-                        OrElse db = "int2" _
-                        OrElse db = "smallint" _
-                        OrElse db = "int4" _
-                        OrElse db = "int" _
-                        OrElse db = "integer" _
-                        OrElse db = "int8" _
-                        OrElse db = "bigint" _
-                        OrElse db = "number" _
-                        OrElse db = "numeric" _
-                        OrElse db = "decimal" _
-                        OrElse db = "money" _
-                        OrElse db = "smallmoney" _
-                        OrElse db = "float4" _
-                        OrElse db = "real" _
-                        OrElse db = "float8" _
-                        OrElse db = "float" _
-                        OrElse db = "double precision" _
-                        OrElse db = "oid" _
+                        typeName = dr.GetDataTypeName(x).ToLower()
+                        If typeName = "tinyint" _
+                        OrElse typeName = "int2" _
+                        OrElse typeName = "smallint" _
+                        OrElse typeName = "int4" _
+                        OrElse typeName = "int" _
+                        OrElse typeName = "integer" _
+                        OrElse typeName = "int8" _
+                        OrElse typeName = "bigint" _
+                        OrElse typeName = "number" _
+                        OrElse typeName = "numeric" _
+                        OrElse typeName = "decimal" _
+                        OrElse typeName = "money" _
+                        OrElse typeName = "smallmoney" _
+                        OrElse typeName = "float4" _
+                        OrElse typeName = "real" _
+                        OrElse typeName = "float8" _
+                        OrElse typeName = "float" _
+                        OrElse typeName = "double precision" _
+                        OrElse typeName = "oid" _
                         Then
-                            db = dr.GetDataTypeName(x).ToLower()
-                            If db = "tinyint" Then
+                            If typeName = "tinyint" Then
                                 column.DataType = Type.GetType("System.Byte")
-                            ElseIf db = "int2" _
-                            OrElse db = "smallint" Then
+                            ElseIf typeName = "int2" _
+                            OrElse typeName = "smallint" Then
                                 column.DataType = Type.GetType("System.Int16")
-                            ElseIf db = "int4" _
-                            OrElse db = "int" _
-                            OrElse db = "integer" Then
+                            ElseIf typeName = "int4" _
+                            OrElse typeName = "int" _
+                            OrElse typeName = "integer" Then
                                 column.DataType = Type.GetType("System.Int32")
-                            ElseIf db = "int8" _
-                            OrElse db = "bigint" _
-                            OrElse db = "oid" Then
+                            ElseIf typeName = "int8" _
+                            OrElse typeName = "bigint" _
+                            OrElse typeName = "oid" Then
                                 ' oid is mapped to Int64 together with int8 and bigint.
                                 column.DataType = Type.GetType("System.Int64")
-                            ElseIf db = "number" _
-                            OrElse db = "numeric" _
-                            OrElse db = "decimal" _
-                            OrElse db = "money" _
-                            OrElse db = "smallmoney" Then
+                            ElseIf typeName = "number" _
+                            OrElse typeName = "numeric" _
+                            OrElse typeName = "decimal" _
+                            OrElse typeName = "money" _
+                            OrElse typeName = "smallmoney" Then
                                 column.DataType = Type.GetType("System.Decimal")
 
-                            ElseIf db = "float4" _
-                            OrElse db = "real" Then
+                            ElseIf typeName = "float4" _
+                            OrElse typeName = "real" Then
                                 column.DataType = Type.GetType("System.Single")
 
-                            ElseIf db = "float8" _
-                            OrElse db = "float" _
-                            OrElse db = "double precision" Then
+                            ElseIf typeName = "float8" _
+                            OrElse typeName = "float" _
+                            OrElse typeName = "double precision" Then
                                 column.DataType = Type.GetType("System.Double")
 
                             End If
                             ' Numeric columns use the centered style instead of the NullTextColumn
                             ' created above.
-                            NpgsqlCol = New CenteredTextColumn()
-                            colstyle = NpgsqlCol
-                            NpgsqlCol = Nothing
-                        ElseIf db = "date" _
-                         OrElse db = "datetime" _
-                         OrElse db = "timestamp" _
-                         OrElse db = "timestamp without time zone" _
-                         OrElse db = "time" _
-                         OrElse db = "smalldatetime" _
-                         OrElse db = "timestamptz" _
-                         OrElse db = "timetz" _
-                         OrElse db = "timestamp with time zone" _
-                         OrElse db = "timestamp with local time zone" _
+                            colstyle = New CenteredTextColumn()
+                        ElseIf typeName = "date" _
+                         OrElse typeName = "datetime" _
+                         OrElse typeName = "timestamp" _
+                         OrElse typeName = "timestamp without time zone" _
+                         OrElse typeName = "time" _
+                         OrElse typeName = "smalldatetime" _
+                         OrElse typeName = "timestamptz" _
+                         OrElse typeName = "timetz" _
+                         OrElse typeName = "timestamp with time zone" _
+                         OrElse typeName = "timestamp with local time zone" _
                          Then
-                            db = dr.GetDataTypeName(x).ToLower()
-                            If db = "date" Then
+                            If typeName = "date" Then
                                 colstyle.Format = "d"
-                            ElseIf db = "timestamp" _
-                            OrElse db = "timestamp without time zone" Then
+                            ElseIf typeName = "timestamp" _
+                            OrElse typeName = "timestamp without time zone" Then
                                 colstyle.Format = "G"
-                            ElseIf db = "smalldatetime" Then
+                            ElseIf typeName = "smalldatetime" Then
                                 colstyle.Format = "g"
-                            ElseIf db = "timestamptz" Then
+                            ElseIf typeName = "timestamptz" Then
                                 ' zz writes the offset in hours, for example +09; the next branch
                                 ' uses zzz, which gives +09:00.
                                 colstyle.Format = "yyyy/MM/dd H:mm:sszz"
-                            ElseIf db = "timestamp with time zone" Then
+                            ElseIf typeName = "timestamp with time zone" Then
                                 colstyle.Format = "yyyy/MM/dd H:mm:sszzz"
-                            ElseIf db = "time" Then
+                            ElseIf typeName = "time" Then
                                 colstyle.Format = "T"
-                            ElseIf db = "timetz" Then
+                            ElseIf typeName = "timetz" Then
                                 colstyle.Format = "H:mm:sszz"
                             End If
                             column.DataType = Type.GetType("System.DateTime")
 
-                        ElseIf db = "raw" Then
+                        ElseIf typeName = "raw" Then
                         End If
 
-                        dt2.Add(column)
+                        dta.Columns.Add(column)
                         colstyle.HeaderText = dr.GetName(x)
                         ' New columns are added without a name, so they take the default names
                         ' Column1, Column2, … in the order they are added. The style for field x
@@ -521,49 +513,44 @@ Namespace SQLShower
                         column = Nothing
                     Next
 
-                    dt2 = Nothing
-
                     ' The new tab enters the control only here, after its columns are known.
                     ' Selecting it raises OnChangeSelectedTab, which is suppressed at this point.
                     If _isNewCreate_ Then
-                        tabctl = tabResult
-                        tabctl.TabPages.Add(_TabPage_)
-                        tabctl.SelectedIndex = tabctl.TabPages.Count - 1
+                        Me.tabResult.TabPages.Add(_TabPage_)
+                        Me.tabResult.SelectedIndex = Me.tabResult.TabPages.Count - 1
 
                         ' Name is taken from the count after the add, while Text was taken before
                         ' it. With one existing tab, for example, Text is "Result1" and Name is
                         ' "Result2".
-                        tabctl.SelectedTab.Name = "Result" & tabctl.TabPages.Count
-
-                        tabctl = Nothing
+                        Me.tabResult.SelectedTab.Name = "Result" & Me.tabResult.TabPages.Count
                     End If
 
                     Do While dr.Read()
-                        field = dta.NewRow()
+                        row = dta.NewRow()
 
                         With dr
                             values = New Object(ccnt - 1) {}
                             .GetValues(values)
                             For x = 0 To ccnt - 1
-                                db = .GetDataTypeName(x).ToLower()
+                                typeName = .GetDataTypeName(x).ToLower()
 
                                 ' raw and bytea are not in either type list, so their columns keep
                                 ' the default String type and accept the hex text produced here.
-                                If (db = "raw") Then
+                                If (typeName = "raw") Then
                                     '-- byte配列を文字列に置き換える
-                                    field.Item(x) = HexConverter.ToHexString(values(x))
-                                ElseIf (db = "bytea") Then
+                                    row.Item(x) = HexConverter.ToHexString(values(x))
+                                ElseIf (typeName = "bytea") Then
                                     '-- byte配列を文字列に置き換える
-                                    field.Item(x) = HexConverter.ToByteaString(values(x))
+                                    row.Item(x) = HexConverter.ToByteaString(values(x))
                                 Else
-                                    field.Item(x) = values(x)
+                                    row.Item(x) = values(x)
                                 End If
 
                             Next
                         End With
 
-                        dta.Rows.Add(field)
-                        field = Nothing
+                        dta.Rows.Add(row)
+                        row = Nothing
                     Loop
                     _TabPage_.ResultGrid.DataSource = _TabPage_.ResultTable
                     ' The style is added after binding: a bound grid takes a newly added style as its
@@ -581,11 +568,11 @@ Namespace SQLShower
                     ' Returning 1 marks a row-count statement. Explain acts only on a 0 result,
                     ' which is the result-set path.
                     Me.UpdatedRecords(ncnt)
-                    mx = 1
+                    result = 1
                 Else
                     MessageBox.Show("Database Information", "SQL Typeが不明です。", _
                     MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    mx = -1
+                    result = -1
                 End If
 
                 '-- タグに最後に実行したコマンドを設定する
@@ -611,45 +598,45 @@ Namespace SQLShower
                 If pgexp IsNot Nothing AndAlso pgexp.Hint <> "" Then
                     ExeErrMsg = ExeErrMsg & System.Environment.NewLine & pgexp.Hint
                 End If
-                mx = -1
+                result = -1
             Catch exp As System.ArgumentOutOfRangeException
                 ExeErrMsg = "SQL文が入力されていません。"
-                mx = -1
+                result = -1
             Catch e As Exception
                 ' Other errors are logged only. ExeErrMsg stays empty, so no error box is shown
                 ' for them.
                 Program.LogException(e, "")
-                mx = -1
+                result = -1
             Finally
                 Try
                     ' If ExecuteReader threw, dr is still Nothing and Close fails. That is caught
                     ' here, and the return value becomes -1 even when the read itself succeeded
                     ' but closing failed.
                     dr.Close()
-                Catch ex12 As Exception
-                    mx = -1
+                Catch ex As Exception
+                    result = -1
                 End Try
                 dr = Nothing
                 ' Collected notices take precedence over the completion message; only one of the
                 ' two is shown. Both are cleared afterwards, so neither is repeated on the next
                 ' run.
-                If Me.pbInitialMessage.Length > 0 Then
-                    MessageBox.Show(Me.pbInitialMessage.Substring(System.Environment.NewLine.Length), "Database Information", _
+                If Me.psNoticeText.Length > 0 Then
+                    MessageBox.Show(Me.psNoticeText.Substring(System.Environment.NewLine.Length), "Database Information", _
                     MessageBoxButtons.OK, MessageBoxIcon.Information)
-                ElseIf Me.pbInitialDatabase.Length > 0 Then
-                    MessageBox.Show(Me.pbInitialDatabase, "Database Information", _
+                ElseIf Me.psCompletionText.Length > 0 Then
+                    MessageBox.Show(Me.psCompletionText, "Database Information", _
                     MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
-                Me.pbInitialMessage = ""
-                Me.pbInitialDatabase = ""
+                Me.psNoticeText = ""
+                Me.psCompletionText = ""
                 If ExeErrMsg.Length > 0 Then
                     MessageBox.Show(ExeErrMsg, "Database Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
                 ExeErrMsg = ""
                 Cursor = Cursors.Default
             End Try
-            Me.pbTab_Selected_Enabled = False
-            Return mx
+            Me.pbTab_Selected_Suppressed = False
+            Return result
         End Function
 
 
@@ -668,7 +655,7 @@ Namespace SQLShower
         '\* 機能    : 処理完了メッセージを設定する.
         '\***********************************************************************/
         Private Sub UpdatedRecordsAll()
-            Me.pbInitialDatabase = "処理が完了しました。"
+            Me.psCompletionText = "処理が完了しました。"
         End Sub
 
 
@@ -909,7 +896,7 @@ Namespace SQLShower
                         ' with one entry per table column in the same order. Before any result
                         ' exists, DataSource is Nothing, and the error is reported by the catch
                         ' blocks below.
-                        For j = 0 To CType(.Columns.Count - 1, Integer)
+                        For j = 0 To .Columns.Count - 1
                             If j <> 0 Then
                                 dt.Write(",")
                             End If
@@ -925,8 +912,8 @@ Namespace SQLShower
 
                         'データの処理
                         '\-----------------------------------------------------------------------/
-                        For i = 0 To CType(.rows.count - 1, Integer)
-                            For j = 0 To CType(.Columns.Count - 1, Integer)
+                        For i = 0 To .rows.count - 1
+                            For j = 0 To .Columns.Count - 1
                                 If j <> 0 Then
                                     dt.Write(",")
                                 End If
@@ -1037,27 +1024,25 @@ Namespace SQLShower
         '\* 名称    : Explain().
         '\* 機能    : Explainを行うモジュール.
         '\***********************************************************************/
-        Private Overloads Sub Explain(ByVal nti As QueryResultTab, Optional ByVal isNewCreate As Boolean = False)
+        Private Overloads Sub Explain(ByVal resultTab As QueryResultTab, Optional ByVal isNewCreate As Boolean = False)
             Me.rtfSQL.Select()
             Try
-                Dim removedText As String = Me.rtfSQL.Text
-                Dim explainWord As String
+                Dim sqlText As String = Me.rtfSQL.Text
                 Dim explainSql As String
-                explainWord = "explain"
                 ' The statement is sent as "explain " followed by the editor text, with host
                 ' variables bound.
-                explainSql = explainWord & " " & removedText
+                explainSql = "explain " & sqlText
                 ' History is disabled inside RunCommand because the history and Tag should hold
                 ' the user's text, not the explain statement. Both are set here only when a result
                 ' set came back.
-                If Me.RunCommand(nti, explainSql, isNewCreate, True, False) = 0 Then
+                If Me.RunCommand(resultTab, explainSql, isNewCreate, True, False) = 0 Then
                     ' Only the first plan column is resized. Its width is computed from the loaded
                     ' rows.
-                    nti.ResultGrid.TableStyles.Item(0).GridColumnStyles.Item(0).Width = Me.GetColumnWidthBestFit(nti, 0)
-                    nti.Tag = removedText
+                    resultTab.ResultGrid.TableStyles.Item(0).GridColumnStyles.Item(0).Width = Me.GetColumnWidthBestFit(resultTab, 0)
+                    resultTab.Tag = sqlText
 
                     '-- 実行履歴に追加する.
-                    nti.InsertSqlLog(removedText)
+                    resultTab.InsertSqlLog(sqlText)
                 End If
             Catch err As Npgsql.NpgsqlException
                 Dim errcode As String = ""
@@ -1084,8 +1069,8 @@ Namespace SQLShower
             Try
                 TabPageNew.Text = "Result" & Me.tabResult.TabPages.Count
                 Me.Explain(TabPageNew, True)
-            Catch n As Exception
-                MessageBox.Show(n.ToString(), "エラー")
+            Catch ex As Exception
+                MessageBox.Show(ex.ToString(), "エラー")
             End Try
         End Sub
 
@@ -1118,10 +1103,10 @@ Namespace SQLShower
         '\* 機能    : 最適なカラムピクセル幅を取得する.
         '\* 作成日  : 2006.9.20
         '\***********************************************************************/
-        Private Function GetColumnWidthBestFit(ByVal ops As QueryResultTab, ByVal colnum As Integer) As Integer
+        Private Function GetColumnWidthBestFit(ByVal resultTab As QueryResultTab, ByVal colnum As Integer) As Integer
             Dim x As Integer
 
-            With ops.ResultGrid
+            With resultTab.ResultGrid
                 Dim maxsize As Integer = 0
                 Dim g As Graphics = .CreateGraphics()
                 Dim s As SizeF = g.MeasureString(" ", .Font)
@@ -1167,16 +1152,16 @@ Namespace SQLShower
             Dim cf As DataFormats.Format
             Dim obj As Object
             ' The base type name is tested, so controls derived from these classes match.
-            Dim activeNanme As String = Me.ActiveControl.GetType().BaseType.Name
+            Dim activeName As String = Me.ActiveControl.GetType().BaseType.Name
 
-            If activeNanme = "RichTextBox" OrElse activeNanme = "RichTextBoxEx" Then
+            If activeName = "RichTextBox" OrElse activeName = "RichTextBoxEx" Then
                 box = CType(Me.ActiveControl, System.Windows.Forms.RichTextBox)
                 cf = DataFormats.GetFormat(DataFormats.UnicodeText)
                 ' Only Unicode text is pasted into rich text boxes, so formatting from the
                 ' clipboard is not pasted.
                 box.Paste(cf)
                 box = Nothing
-            ElseIf activeNanme = "DataGridTextBox" OrElse activeNanme = "TextBox" OrElse activeNanme = "TextBoxBase" Then
+            ElseIf activeName = "DataGridTextBox" OrElse activeName = "TextBox" OrElse activeName = "TextBoxBase" Then
                 ' This call is late-bound and relies on the control exposing Paste.
                 obj = Me.ActiveControl
                 obj.Paste()
@@ -1196,8 +1181,8 @@ Namespace SQLShower
         '\***********************************************************************/
         Private Sub CopyText()
             Dim obj As Object
-            Dim activeNanme As String = Me.ActiveControl.GetType().BaseType.Name
-            If activeNanme = "RichTextBox" OrElse activeNanme = "DataGridTextBox" OrElse activeNanme = "RichTextBoxEx" OrElse activeNanme = "DataGridTExtBox" OrElse activeNanme = "TextBox" OrElse activeNanme = "TextBoxBase" Then
+            Dim activeName As String = Me.ActiveControl.GetType().BaseType.Name
+            If activeName = "RichTextBox" OrElse activeName = "DataGridTextBox" OrElse activeName = "RichTextBoxEx" OrElse activeName = "TextBox" OrElse activeName = "TextBoxBase" Then
                 obj = Me.ActiveControl
                 obj.Copy()
             End If
@@ -1211,8 +1196,8 @@ Namespace SQLShower
 
         Private Sub CutText()
             Dim obj As Object
-            Dim activeNanme As String = Me.ActiveControl.GetType().BaseType.Name
-            If activeNanme = "RichTextBox" OrElse activeNanme = "DataGridTextBox" OrElse activeNanme = "RichTextBoxEx" OrElse activeNanme = "TextBox" OrElse activeNanme = "TextBoxBase" Then
+            Dim activeName As String = Me.ActiveControl.GetType().BaseType.Name
+            If activeName = "RichTextBox" OrElse activeName = "DataGridTextBox" OrElse activeName = "RichTextBoxEx" OrElse activeName = "TextBox" OrElse activeName = "TextBoxBase" Then
                 obj = Me.ActiveControl
                 obj.Cut()
             End If
@@ -1255,7 +1240,7 @@ Namespace SQLShower
             End Select
 
             Select Case Me.ActiveControl.GetType().BaseType.Name
-                Case "DataGridTextBox", "RichTextBox", "RichTextBoxEx", "TextBox", "DataGridTextBox", "TextBoxBase"
+                Case "DataGridTextBox", "RichTextBox", "RichTextBoxEx", "TextBox", "TextBoxBase"
                     Me.mnuSelectall.Enabled = True
                     Me.mnuCopy.Enabled = True
                 Case Else
@@ -1332,7 +1317,7 @@ Namespace SQLShower
             ' While RunCommand is running, the flag is True and the editor text is neither saved
             ' nor replaced. Selecting a new result tab from code then leaves the SQL being run in
             ' the editor.
-            If Me.pbTab_Selected_Enabled = False Then
+            If Me.pbTab_Selected_Suppressed = False Then
                 Dim sel As QueryResultTab = CType(sender.SelectedTab, QueryResultTab)
                 ' After a tab is removed, the indices shift. The stored previous index may then
                 ' point at a different tab or past the end, so the editor text is not written back
