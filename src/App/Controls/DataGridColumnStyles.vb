@@ -32,9 +32,9 @@ Namespace App.Controls
             ByVal foreBrush As Brush, _
             ByVal alignToRight As Boolean)
 
-            Dim Centralized As String
+            Dim displayLine As String
             Dim Source_value As Object = Me.GetColumnValueAtRow(Source, rowNum)
-            Centralized = printTakeOutLine(Source_value)
+            displayLine = toDisplayLine(Source_value)
 
         End Sub
 
@@ -75,9 +75,9 @@ Namespace App.Controls
             ByVal foreBrush As Brush, _
             ByVal alignToRight As Boolean)
 
-            Dim centerStr As String
+            Dim cellText As String
             Dim Source_value As Object = Me.GetColumnValueAtRow(Source, rowNum)
-            centerStr = GetText(Source_value)
+            cellText = GetText(Source_value)
 
             Dim sf As New StringFormat
             ' Far puts the text against the right edge for left-to-right text. NoWrap keeps long
@@ -97,7 +97,7 @@ Namespace App.Controls
 
             '小さくする
             workBounds.Inflate(-1, -2)
-            g.DrawString(centerStr, Me.DataGridTableStyle.DataGrid.Font, _
+            g.DrawString(cellText, Me.DataGridTableStyle.DataGrid.Font, _
                 foreBrush, workBounds, sf)
 
             'リソースを解放

@@ -32,7 +32,7 @@ Namespace App.Controls
                 '保管
                 _text = pText
                 '表示形式へ変換
-                Me.Text = printTakeOutString(pText)
+                Me.Text = toCaption(pText)
 
             Catch ex As Exception
                 ' _text is already stored, so a failure in display formatting still leaves the
@@ -44,13 +44,13 @@ Namespace App.Controls
 
         ''EventHandler Initialize
         Private Sub initEventHandler()
-            AddHandler Me.Click, AddressOf Me_PastText
+            AddHandler Me.Click, AddressOf Me_PasteText
         End Sub
 
         ''' <summary>
         ''' Replaces the whole text of the target box rather than inserting at the caret.
         ''' </summary>
-        Private Sub Me_PastText(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub Me_PasteText(ByVal sender As Object, ByVal e As System.EventArgs)
             '置き換え
             pTB.Text = Me.SnippetText
         End Sub
@@ -75,7 +75,7 @@ Namespace App.Controls
                 ' The raw value is kept for pasting, and the caption gets only the formatted form.
                 _text = Value
                 '表示形式へ変換
-                Me.Text = (printTakeOutString(_text))
+                Me.Text = (toCaption(_text))
             End Set
         End Property
 

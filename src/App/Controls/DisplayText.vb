@@ -5,7 +5,7 @@ Namespace App.Controls
         ''' <summary>
         ''' 表示用の文字列: 改行とタブを空白にした1行を、MaxLength 桁を超える分は "..." で切る.
         ''' </summary>
-        Private Function printTakeOutString(ByVal pText As String) As String
+        Private Function toCaption(ByVal pText As String) As String
             Dim line As String = ToOneLine(pText)
             If line.Length > Me.MaxLength Then
                 line = line.Substring(0, Me.MaxLength) & "..."
@@ -24,7 +24,7 @@ Namespace App.Controls
         ''' <summary>
         ''' 値の1行表示. DBNull は NullText.
         ''' </summary>
-        Private Function printTakeOutLine(ByVal value As Object) As String
+        Private Function toDisplayLine(ByVal value As Object) As String
             If TypeOf value Is DBNull Then
                 Return NullText
             End If
