@@ -64,8 +64,8 @@ Public Class AboutForm2
     End Sub
 
     Private Sub cmdRegist_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim fmMaster As New AboutForm
-        If fmMaster.ShowDialog() = DialogResult.OK Then
+        Dim dlgRegist As New AboutForm
+        If dlgRegist.ShowDialog() = DialogResult.OK Then
             cmdRegist.Visible = False
             lblLicenseTo.Text = lblLicenseTo.Text & " " & Program.LicenseTo
         End If
