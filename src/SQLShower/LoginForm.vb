@@ -214,7 +214,7 @@ Namespace SQLShower
                         Select Case se.ErrorCode
                             ' These three codes show only the message with a warning icon. Any
                             ' other code shows the full exception text with an error icon.
-                            Case &H274C, &H274D, &H2AF9
+                            Case SocketError.TimedOut, SocketError.ConnectionRefused, SocketError.HostNotFound
                                 MessageBox.Show("NET-" & se.ErrorCode & " : " & se.Message, "Network Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             Case Else
                                 MessageBox.Show("NET-" & se.ErrorCode & " : " & se.ToString, "Network Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -229,7 +229,7 @@ Namespace SQLShower
             Catch ex As SocketException
                 Select Case ex.ErrorCode
                     ' Same handling as the wrapped SocketException above.
-                    Case &H274C, &H274D, &H2AF9
+                    Case SocketError.TimedOut, SocketError.ConnectionRefused, SocketError.HostNotFound
                         MessageBox.Show("NET-" & ex.ErrorCode & " : " & ex.Message, "Network Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Case Else
                         MessageBox.Show("NET-" & ex.ErrorCode & " : " & ex.ToString, "Network Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
