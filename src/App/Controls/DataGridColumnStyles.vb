@@ -8,8 +8,8 @@ Namespace App.Controls
         Inherits System.Windows.Forms.DataGridTextBoxColumn
 
         Friend Sub New()
-            ' Program.NullText is read once, when the column is built, so later changes to it do not
-            ' reach existing columns.
+            ' Program.NullText is read once, when the column is built, so later changes to it
+            ' do not reach existing columns.
             Me.NullText = SQLShower.Program.NullText
         End Sub
 
